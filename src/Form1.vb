@@ -219,6 +219,8 @@ Public Class Form1
             AVR_Close()
             FT232R_Close()
         Catch ex As Exception
+            FT_Close(FT_Handle)
+            FT232R_reset()
             MsgBox(ex.Message, MsgBoxStyle.Critical, "FanduineW1")
         End Try
 
@@ -262,6 +264,8 @@ Public Class Form1
             MsgBox(My.Resources.MsgwriteSuccess, MsgBoxStyle.OkOnly, "FanduineW1")
 
         Catch ex As AVR_RW_Exception
+            FT_Close(FT_Handle)
+            FT232R_reset()
             MsgBox(ex.Message, MsgBoxStyle.Critical, "FanduineW1")
         End Try
 
@@ -516,8 +520,8 @@ Public Class Form1
             Throw New AVR_RW_Exception(My.Resources.ErrReadFlashFile)
         End If
         ' IHEXファイルの最初と最後のアドレスからROW(PAGE)No及びROW(PAGE)内でのByteアドレスの算出
-        BgnPageNum = Math.Round(BgnAdr / (DType * 2))
-        EndPageNum = Math.Round(EndAdr / (DType * 2))
+        BgnPageNum = BgnAdr \ (DType * 2)
+        EndPageNum = EndAdr \ (DType * 2)
         BgnPageAdr = Math.Round(BgnAdr / 2 - BgnPageNum * DType)
         EndPageAdr = Math.Round(EndAdr / 2 - EndPageNum * DType)
         ' Writeバッファに確認データをセット
@@ -528,7 +532,7 @@ Public Class Form1
                 ' Each word takes its low byte from the even address and its high byte from the
                 ' next address. Bytes outside the file range stay &HFF, the erased value. For
                 ' example, file bytes 0C 94 at addresses 0 and 1 make the word &H940C.
-                LAdr = (i * DType + j) * 2
+                LAdr = ((BgnPageNum + i) * DType + j) * 2
                 HAdr = LAdr + 1
 
                 If LAdr >= BgnAdr And LAdr <= EndAdr Then
@@ -595,7 +599,7 @@ Public Class Form1
             End If
             ' Compared Wrirevalue on Chip &  Flash Gile
             For j = 0 To DType - 1
-                HAdr = (i * DType + j) * 2 + 1
+                HAdr = ((BgnPageNum + i) * DType + j) * 2 + 1
                 ' Only words whose high byte lies inside the file are compared. The &HFF padding
                 ' after the image is not checked, and neither is a final odd byte without its
                 ' pair.
@@ -640,8 +644,8 @@ Public Class Form1
         End If
 
         ' IHEXファイルの最初と最後のアドレスからROW(PAGE)No及びROW(PAGE)内でのByteアドレスの算出
-        BgnPageNum = Math.Round(BgnAdr / DType)
-        EndPageNum = Math.Round(EndAdr / DType)
+        BgnPageNum = BgnAdr \ DType
+        EndPageNum = EndAdr \ DType
         BgnPageAdr = BgnAdr - BgnPageNum * DType
         EndPageAdr = EndAdr - EndPageNum * DType
         ' Writeバッファに確認データをセット
@@ -649,8 +653,8 @@ Public Class Form1
 
         For i = 0 To EndPageNum - BgnPageNum
             For j = 0 To DType - 1
-                ' Byte address within the image, with no factor of two as in flash.
-                Adr = ((i * DType) + j)
+                ' Byte address in the EEPROM, with no factor of two as in flash.
+                Adr = (((BgnPageNum + i) * DType) + j)
                 If Adr >= BgnAdr And Adr <= EndAdr Then
                     WriteData(i, j) = (FileData(Adr - BgnAdr))
                 Else
