@@ -85,8 +85,9 @@ static void load_image(Device *d)
     f = fopen(path, "rb");
     if (!f)
         return;
-    if (fread(d->flash, 1, FLASH_BYTES, f) + fread(d->eeprom, 1, EEPROM_BYTES, f) + fread(d->fuse, 1, 3, f) == 0)
-        fprintf(stderr, "ftd2xx stand-in: %s is empty\n", path);
+    fread(d->flash, 1, FLASH_BYTES, f);
+    fread(d->eeprom, 1, EEPROM_BYTES, f);
+    fread(d->fuse, 1, 3, f);
     fclose(f);
 }
 
@@ -123,7 +124,7 @@ static void init_devices(void)
         if (!colon)
             continue;
         *colon = 0;
-        snprintf(d->serial, sizeof d->serial, "%s", word);
+        snprintf(d->serial, sizeof d->serial, "%.8s", word);
         d->signature = (uint32_t)strtoul(colon + 1, NULL, 16);
         memset(d->flash, 0xFF, FLASH_BYTES);
         memset(d->eeprom, 0xFF, EEPROM_BYTES);
