@@ -70,19 +70,19 @@ static int page_words(Device *d)
     return (s == 0x1E9406 || s == 0x1E940B || s == 0x1E950F) ? 64 : 32;
 }
 
-static void image_path(Device *d, char *path, size_t size)
+/* The chip's image file in FTD2XX_IMAGE_DIR, or NULL when that is not set. */
+static FILE *open_image(Device *d, const char *mode)
 {
-    snprintf(path, size, "%s/%s.bin", getenv("FTD2XX_IMAGE_DIR"), d->serial);
+    char path[4096];
+    if (!getenv("FTD2XX_IMAGE_DIR"))
+        return NULL;
+    snprintf(path, sizeof path, "%s/%s.bin", getenv("FTD2XX_IMAGE_DIR"), d->serial);
+    return fopen(path, mode);
 }
 
 static void load_image(Device *d)
 {
-    char path[4096];
-    FILE *f;
-    if (!getenv("FTD2XX_IMAGE_DIR"))
-        return;
-    image_path(d, path, sizeof path);
-    f = fopen(path, "rb");
+    FILE *f = open_image(d, "rb");
     if (!f)
         return;
     fread(d->flash, 1, FLASH_BYTES, f);
@@ -93,12 +93,7 @@ static void load_image(Device *d)
 
 static void save_image(Device *d)
 {
-    char path[4096];
-    FILE *f;
-    if (!getenv("FTD2XX_IMAGE_DIR"))
-        return;
-    image_path(d, path, sizeof path);
-    f = fopen(path, "wb");
+    FILE *f = open_image(d, "wb");
     if (!f)
         return;
     fwrite(d->flash, 1, FLASH_BYTES, f);
