@@ -583,7 +583,7 @@ Public Class Form1
             ' In HVSP mode the device is returned to no-operation before the read-back.
             AVR_LoadNoOperationCommand_HV(er)
             If er <> ERR_Valid Then
-                Return
+                Throw New AVR_RW_Exception(My.Resources.ErrWriteFlash)
             End If
         End If
 
@@ -730,7 +730,7 @@ Public Class Form1
         Dim Fline As String
         Dim Adr As String
         Dim Data As String = "0"
-        Dim strm1 As StreamReader
+        Dim strm1 As StreamReader = Nothing
         Dim i, j As Int32
         Dim DataLength As Int32
 
@@ -784,6 +784,8 @@ Public Class Form1
             ' Any failure becomes ERR_Invalid, including a missing file, bad hex digits or
             ' overrunning Buff.
             er = ERR_Invalid
+        Finally
+            If strm1 IsNot Nothing Then strm1.Dispose()
         End Try
 
 
@@ -1050,7 +1052,7 @@ Public Class Form1
         AVR_WR_LV(4, WRH, RR, er)
         If er = ERR_Valid Then
             AVR_Ready = 0
-            While (AVR_Ready <> 0)
+            While (AVR_Ready = 0 And er = ERR_Valid)
                 AVR_Busy_LV(AVR_Ready, er)
                 Threading.Thread.Sleep(20)
             End While
@@ -1059,7 +1061,7 @@ Public Class Form1
             AVR_WR_LV(4, WRL, RR, er)
             If er = ERR_Valid Then
                 AVR_Ready = 0
-                While (AVR_Ready <> 0)
+                While (AVR_Ready = 0 And er = ERR_Valid)
                     AVR_Busy_LV(AVR_Ready, er)
                     Threading.Thread.Sleep(20)
                 End While
@@ -1218,8 +1220,8 @@ Public Class Form1
         WR(3) = &H0
 
         AVR_Instruction_LV(4, WR, ins, DataCnt, er)
-        DataCnt += 1
         ins(DataCnt) = &H1F
+        DataCnt += 1
 
         AVR_Busy_LV(AVR_Ready, er)
         If er = ERR_Invalid Or AVR_Ready = 0 Then
@@ -1325,8 +1327,8 @@ Public Class Form1
         WR(3) = &H0
 
         AVR_Instruction_LV(4, WR, ins, DataCnt, er)
-        DataCnt += 1
         ins(DataCnt) = &H1F
+        DataCnt += 1
 
         AVR_Busy_LV(AVR_Ready, er)
         If er = ERR_Invalid Or AVR_Ready = 0 Then

@@ -13,6 +13,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <time.h>
 
 #define FT_OK 0
 #define FT_INVALID_HANDLE 1
@@ -28,6 +29,7 @@
 #define FLASH_BYTES 32768
 #define EEPROM_BYTES 1024
 #define QUEUE_BYTES 65536
+#define WRITE_MS 5 /* an LVSP write keeps the chip busy about this long, as the datasheet's 4.5 ms */
 
 /* Pins on the FT232R data bus. */
 #define PIN_POWER 0x01
@@ -59,6 +61,7 @@ typedef struct {
     uint8_t command, addr_low, addr_high, data_low, data_high;
     uint16_t page[64];
     uint8_t eeprom_page[4];
+    double busy_until; /* LVSP: until then F0 answers 01 and instructions are ignored */
 } Device;
 
 static Device devices[MAX_DEVICES];
@@ -178,13 +181,20 @@ static uint8_t signature_byte(Device *d, unsigned i)
     return i < 3 ? (d->signature >> (16 - 8 * i)) & 0xFF : 0;
 }
 
+static double now_ms(void)
+{
+    struct timespec t;
+    clock_gettime(CLOCK_MONOTONIC, &t);
+    return t.tv_sec * 1000.0 + t.tv_nsec / 1e6;
+}
+
 /* The answer of a read instruction, known once its first three bytes are in; -1 for others. */
 static int lvsp_read(Device *d)
 {
     uint8_t *b = d->instr;
     unsigned addr = (b[1] << 8) | b[2];
     switch (b[0]) {
-    case 0xF0: return 0x00;
+    case 0xF0: return now_ms() < d->busy_until ? 0x01 : 0x00;
     case 0x30: return signature_byte(d, b[2]);
     case 0x50: return b[1] == 0x08 ? d->fuse[2] : d->fuse[0];
     case 0x58: return d->fuse[1];
@@ -203,8 +213,10 @@ static void lvsp_execute(Device *d)
         d->enabled = 1;
         return;
     }
-    if (!d->enabled)
+    if (!d->enabled || now_ms() < d->busy_until)
         return;
+    if (b[0] == 0xAC || b[0] == 0x4C || b[0] == 0xC2)
+        d->busy_until = now_ms() + WRITE_MS;
     switch (b[0]) {
     case 0xAC:
         if (b[1] == 0x80) erase(d);

@@ -6,7 +6,7 @@ Public Class DeviceTests
         Dim form = NewForm()
         Dim list = Member(Of ComboBox)(form, "FT232RL_Serial")
         Raise(list, "Click")
-        Assert.Equal({"A9000001", "A9000002", "A9000003", "A9000004"}, list.Items.Cast(Of String)().ToArray())
+        Assert.Equal({"A9000001", "A9000002", "A9000003", "A9000004", "A9000005"}, list.Items.Cast(Of String)().ToArray())
     End Sub
 
     <Theory>

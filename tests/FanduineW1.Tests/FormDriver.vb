@@ -11,7 +11,7 @@ Module FormDriver
     Public ReadOnly ImageDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
     Function NewForm() As FanduineW1.Form1
-        Environment.SetEnvironmentVariable("FTD2XX_DEVICES", "A9000001:1E950F A9000002:1E930B A9000003:1E950F A9000004:1E930B")
+        Environment.SetEnvironmentVariable("FTD2XX_DEVICES", "A9000001:1E950F A9000002:1E930B A9000003:1E950F A9000004:1E930B A9000005:1E950F")
         Environment.SetEnvironmentVariable("FTD2XX_IMAGE_DIR", ImageDir)
         Return New FanduineW1.Form1()
     End Function

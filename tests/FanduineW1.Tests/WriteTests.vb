@@ -1,7 +1,8 @@
 Imports System.IO
 
 ' Job 7: writing fuses, flash and EEPROM with read-back verification, through Form1's own steps in
-' the order Firm_write_Click takes them (its confirmation and result boxes left out).
+' the order Firm_write_Click takes them (its confirmation and result boxes left out), and through
+' the Write button itself.
 Public Class WriteTests
 
     Private ReadOnly folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
@@ -30,13 +31,14 @@ Public Class WriteTests
         Return form
     End Function
 
-    ' Flash from 0x100 over more than one page, the last page only partly filled; EEPROM from 0x0B.
+    ' Flash: in LVSP the ATmega328P's whole 32 KB, in HVSP from 0x100 over a few pages, the last
+    ' only partly filled. EEPROM from 0x0B.
     <Theory>
-    <InlineData("A9000003", False, "DD F7 FD")>
-    <InlineData("A9000004", True, "5D E1 FF")>
-    Public Sub WritesAndVerifiesFusesFlashAndEeprom(serial As String, hvsp As Boolean, fuses As String)
-        Dim flash = Pattern(300, 3), eeprom = Pattern(10, 5)
-        WriteHex("APP.HEX", &H100, flash)
+    <InlineData("A9000003", False, "DD F7 FD", 0, 32768)>
+    <InlineData("A9000004", True, "5D E1 FF", &H100, 300)>
+    Public Sub WritesAndVerifiesFusesFlashAndEeprom(serial As String, hvsp As Boolean, fuses As String, flashStart As Integer, flashLength As Integer)
+        Dim flash = Pattern(flashLength, 3), eeprom = Pattern(10, 5)
+        WriteHex("APP.HEX", flashStart, flash)
         WriteHex("APP.EEP", &HB, eeprom)
         Dim form = FormWithFiles()
         ChooseDevice(form, serial, hvsp)
@@ -49,9 +51,36 @@ Public Class WriteTests
             Assert.Equal(100, Member(Of ProgressBar)(form, bar).Value)
         Next
         Dim image = File.ReadAllBytes(Path.Combine(ImageDir, serial & ".bin"))
-        Assert.Equal(flash, image.Skip(&H100).Take(300).ToArray())
+        Assert.Equal(flash, image.Skip(flashStart).Take(flashLength).ToArray())
         Assert.Equal(eeprom, image.Skip(32768 + &HB).Take(10).ToArray())
         Assert.Equal(fuses, String.Join(" ", {image(32768 + 1024 + 1), image(32768 + 1024), image(32768 + 1024 + 2)}.Select(Function(b) b.ToString("X"))))
+    End Sub
+
+    ' After an error message the next try works: the first stops at a fuse box that is not hex, with
+    ' the FT232R already open. Every message box is answered with its first button, Yes or OK.
+    <Fact>
+    Public Sub NextWriteWorksAfterAnError()
+        WriteHex("APP.HEX", 0, Pattern(200, 1))
+        WriteHex("APP.EEP", 0, Pattern(8, 2))
+        Dim form = FormWithFiles()
+        ChooseDevice(form, "A9000005", False)
+        Dim answers As New Timer With {.Interval = 100}
+        AddHandler answers.Tick, Sub()
+                                     For Each box In Application.OpenForms.OfType(Of Form)().Where(Function(f) TypeOf f IsNot FanduineW1.Form1).ToList()
+                                         box.Controls.OfType(Of Button)().First().PerformClick()
+                                     Next
+                                 End Sub
+        answers.Start()
+        Member(Of CheckBox)(form, "CheckBox_Fuse").Checked = True
+        Member(Of TextBox)(form, "HFuse").Text = "XY"
+        Raise(Member(Of Button)(form, "Firm_write"), "Click")
+        Assert.Equal(0, Member(Of ProgressBar)(form, "ProgressBar_Flash").Value)
+        Member(Of CheckBox)(form, "CheckBox_Fuse").Checked = False
+        Raise(Member(Of Button)(form, "Firm_write"), "Click")
+        answers.Stop()
+
+        Assert.Equal(100, Member(Of ProgressBar)(form, "ProgressBar_Flash").Value)
+        Assert.Equal(100, Member(Of ProgressBar)(form, "ProgressBar_EEPROM").Value)
     End Sub
 
     <Fact>
