@@ -730,7 +730,7 @@ Public Class Form1
         Dim Fline As String
         Dim Adr As String
         Dim Data As String = "0"
-        Dim strm1 As StreamReader = Nothing
+        Dim strm1 As StreamReader
         Dim i, j As Int32
         Dim DataLength As Int32
 
