@@ -272,10 +272,10 @@ Public Class Form1
     End Sub
 
     ' Auto set AVR Device and Revision
-    Private Sub Fuse_Dev_CheckedChanged(sender As Object, e As EventArgs) Handles Fuse_Rev4.CheckedChanged, Fuse_Rev8.CheckedChanged, Fuse_Rev7.CheckedChanged, Fuse_Other.CheckedChanged
+    Private Sub Fuse_Rev_CheckedChanged(sender As Object, e As EventArgs) Handles Fuse_Rev4.CheckedChanged, Fuse_Rev8.CheckedChanged, Fuse_Rev7.CheckedChanged, Fuse_Other.CheckedChanged
         AutoFuse()
     End Sub
-    Private Sub Fuse_Rev_CheckedChanged(sender As Object, e As EventArgs) Handles ATmega88.CheckedChanged, ATmega168.CheckedChanged, ATmega328P.CheckedChanged, ATtiny85.CheckedChanged, OtherDevice2kB.CheckedChanged, OtherDevice8kB.CheckedChanged, OtherDevice16kB.CheckedChanged
+    Private Sub Fuse_Dev_CheckedChanged(sender As Object, e As EventArgs) Handles ATmega88.CheckedChanged, ATmega168.CheckedChanged, ATmega328P.CheckedChanged, ATtiny85.CheckedChanged, OtherDevice2kB.CheckedChanged, OtherDevice8kB.CheckedChanged, OtherDevice16kB.CheckedChanged
         AutoFuse()
     End Sub
 
