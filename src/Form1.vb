@@ -946,7 +946,7 @@ Public Class Form1
 
         AVR_Busy_LV(AVR_Ready, er)
         ' A device that never reports ready is treated as a read failure.
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -986,7 +986,7 @@ Public Class Form1
         WRE(3) = &H0
 
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -994,8 +994,8 @@ Public Class Form1
         AVR_WR_LV(4, WRH, RR, er)
         If er = ERR_Valid Then
             HFuse = RR(3)
-            AVR_Ready = 0
-            While (AVR_Ready <> 0)
+            AVR_Ready = AVR_Is_Busy
+            While (AVR_Ready <> AVR_Is_Busy)
                 AVR_Busy_LV(AVR_Ready, er)
                 Threading.Thread.Sleep(20)
             End While
@@ -1003,8 +1003,8 @@ Public Class Form1
             AVR_WR_LV(4, WRL, RR, er)
             If er = ERR_Valid Then
                 LFuse = RR(3)
-                AVR_Ready = 0
-                While (AVR_Ready <> 0)
+                AVR_Ready = AVR_Is_Busy
+                While (AVR_Ready <> AVR_Is_Busy)
                     AVR_Busy_LV(AVR_Ready, er)
                     Threading.Thread.Sleep(20)
                 End While
@@ -1043,7 +1043,7 @@ Public Class Form1
         WRE(3) = &H0
 
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1051,8 +1051,8 @@ Public Class Form1
         WRH(3) = HFuseByte
         AVR_WR_LV(4, WRH, RR, er)
         If er = ERR_Valid Then
-            AVR_Ready = 0
-            While (AVR_Ready = 0 And er = ERR_Valid)
+            AVR_Ready = AVR_Is_Busy
+            While (AVR_Ready = AVR_Is_Busy And er = ERR_Valid)
                 AVR_Busy_LV(AVR_Ready, er)
                 Threading.Thread.Sleep(20)
             End While
@@ -1060,8 +1060,8 @@ Public Class Form1
             WRL(3) = LFuseByte
             AVR_WR_LV(4, WRL, RR, er)
             If er = ERR_Valid Then
-                AVR_Ready = 0
-                While (AVR_Ready = 0 And er = ERR_Valid)
+                AVR_Ready = AVR_Is_Busy
+                While (AVR_Ready = AVR_Is_Busy And er = ERR_Valid)
                     AVR_Busy_LV(AVR_Ready, er)
                     Threading.Thread.Sleep(20)
                 End While
@@ -1090,7 +1090,7 @@ Public Class Form1
 
 
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1138,7 +1138,7 @@ Public Class Form1
         ins(DataCnt) = &H1F
         DataCnt += 1
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1202,7 +1202,7 @@ Public Class Form1
         ins(DataCnt) = &H1F
         DataCnt += 1
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1224,7 +1224,7 @@ Public Class Form1
         DataCnt += 1
 
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1259,7 +1259,7 @@ Public Class Form1
         ins(DataCnt) = &H1F
         DataCnt += 1
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1310,7 +1310,7 @@ Public Class Form1
         ins(DataCnt) = &H1F
         DataCnt = DataCnt + 1
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1331,7 +1331,7 @@ Public Class Form1
         DataCnt += 1
 
         AVR_Busy_LV(AVR_Ready, er)
-        If er = ERR_Invalid Or AVR_Ready = 0 Then
+        If er = ERR_Invalid Or AVR_Ready = AVR_Is_Busy Then
             er = ERR_Invalid
             Exit Sub
         End If
@@ -1436,7 +1436,7 @@ Public Class Form1
     ' Busy Check
     Private Sub AVR_Busy_LV(ByRef AVR_Ready As Int32, ByRef er As Int32)
         ' Polls up to 100 times, about 1 ms apart. The device is ready when bit 0 of the last
-        ' returned byte is clear. A timeout reports AVR_Ready = 0 with er still valid, so callers
+        ' returned byte is clear. A timeout reports AVR_Is_Busy with er still valid, so callers
         ' must test both values.
         Dim TimeOut As Int32
         Dim WR(0 To 3) As Byte
@@ -1451,13 +1451,13 @@ Public Class Form1
         While TimeOut > 0
             AVR_WR_LV(4, WR, RR, er)
             If er <> ERR_Valid Then
-                AVR_Ready = 0
+                AVR_Ready = AVR_Is_Busy
                 er = ERR_Invalid
                 Exit Sub
             End If
 
             If (RR(3) And &H1) = 0 Then
-                AVR_Ready = 1
+                AVR_Ready = AVR_Is_Ready
                 er = ERR_Valid
                 Exit Sub
             End If
@@ -1465,7 +1465,7 @@ Public Class Form1
             Threading.Thread.Sleep(1)
         End While
 
-        AVR_Ready = 0
+        AVR_Ready = AVR_Is_Busy
         er = ERR_Valid
     End Sub
 
