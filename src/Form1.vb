@@ -965,7 +965,6 @@ Public Class Form1
     End Sub
     ' Low Voice Mode Fuse Read
     Private Sub AVR_ReadFuse_LV(ByRef HFuse As Byte, ByRef LFuse As Byte, ByRef EFuse As Byte, ByRef er As Int32)
-        'CK
         Dim WRH(0 To 3) As Byte
         Dim WRL(0 To 3) As Byte
         Dim WRE(0 To 3) As Byte
@@ -1021,7 +1020,6 @@ Public Class Form1
     End Sub
     ' Low Voice Mode Fuse Write
     Private Sub AVR_WriteFuse_LV(ByVal HFuseByte As Byte, ByVal LFuseByte As Byte, ByVal EFuseByte As Byte, ByRef er As Int32)
-        'CK
         Dim WRH(0 To 3) As Byte
         Dim WRL(0 To 3) As Byte
         Dim WRE(0 To 3) As Byte
@@ -1571,7 +1569,6 @@ Public Class Form1
     End Sub
     ' High Voice Signature Read
     Private Sub AVR_ReadSignature_HV(ByRef Sigbyte() As Byte, ByRef er As Int32)
-        'CK
         Dim Ins(0 To 3) As Byte
         Dim Iin(0 To 3) As Byte      ' SDI
         Dim RR(0 To 3) As Byte      ' return data
@@ -1831,7 +1828,6 @@ Public Class Form1
     End Sub
 
     Private Sub AVR_LoadWriteFlashCommand_HV(ByRef er As Int32)
-        'CK
         Dim Ins(0 To 0) As Byte
         Dim Iin(0 To 0) As Byte
         Dim RR(0 To 0) As Byte
@@ -1853,7 +1849,6 @@ Public Class Form1
     ''' through AVR_WR_HV.
     ''' </summary>
     Private Sub AVR_LoadFlashPageBuffer_HV(ByVal PageLength As Int32, ByVal HighAdr As Byte, ByVal LowAdr As Byte, ByRef WriteBuff() As Int32, ByRef er As Int32)
-        'CK
         Dim k As Byte
         Dim i As Int32
         Dim WriteHBt As Byte
@@ -1923,7 +1918,6 @@ Public Class Form1
 
     Private Sub AVR_LoadReadFlashCommand_HV(ByRef er As Int32)
 
-        'CK
         Dim Ins(0 To 0) As Byte
         Dim Iin(0 To 0) As Byte
         Dim RR(0 To 0) As Byte
@@ -1942,7 +1936,6 @@ Public Class Form1
     ''' results come from frames 3 and 5. 64 words use 384 of the 401 slots.
     ''' </summary>
     Private Sub AVR_ReadFlashLowAndHighBytes_HV(ByVal PageLength As Int32, ByVal HighAdr As Byte, ByVal LowAdr As Byte, ByRef ReadBuff() As Int32, ByRef er As Int32)
-        'CK
         Dim k As Byte
         Dim i As Int32
 
@@ -2108,7 +2101,6 @@ Public Class Form1
     End Sub
 
     Private Sub AVR_LoadReadEEPROMCommand_HV(ByRef er As Int32)
-        'CK
         Dim Ins(0 To 0) As Byte
         Dim Iin(0 To 0) As Byte
         Dim RR(0 To 0) As Byte
@@ -2125,7 +2117,6 @@ Public Class Form1
     ''' Four frames per byte. The value comes from frame 3, the one after the read frame.
     ''' </summary>
     Private Sub AVR_ReadEEPROMByte_HV(ByVal PageLength As Int32, ByVal HighAdr As Byte, ByVal LowAdr As Byte, ByRef ReadBuff() As Int32, ByRef er As Int32)  'Single Byte Read at EEPROM Address
-        'CK
         Dim k As Byte
         Dim i As Int32
         Dim Ins(0 To 3) As Byte
@@ -2164,7 +2155,6 @@ Public Class Form1
         End If
     End Sub
     Private Sub AVR_LoadNoOperationCommand_HV(ByRef er As Int32)
-        'CK
         Dim Ins(0 To 0) As Byte
         Dim Iin(0 To 0) As Byte
         Dim RR(0 To 0) As Byte
