@@ -964,7 +964,7 @@ Public Class Form1
 
     End Sub
     ' Low Voice Mode Fuse Read
-    Private Sub AVR_ReadFuse_LV(ByRef HFuse As Byte, ByRef LFuse As Byte, ByRef EFuse As Byte, ByRef er As Int32)
+    Private Sub AVR_ReadFuse_LV(ByRef HFuseByte As Byte, ByRef LFuseByte As Byte, ByRef EFuseByte As Byte, ByRef er As Int32)
         Dim WRH(0 To 3) As Byte
         Dim WRL(0 To 3) As Byte
         Dim WRE(0 To 3) As Byte
@@ -992,7 +992,7 @@ Public Class Form1
 
         AVR_WR_LV(4, WRH, RR, er)
         If er = ERR_Valid Then
-            HFuse = RR(3)
+            HFuseByte = RR(3)
             AVR_Ready = AVR_Is_Busy
             While (AVR_Ready <> AVR_Is_Busy)
                 AVR_Busy_LV(AVR_Ready, er)
@@ -1001,7 +1001,7 @@ Public Class Form1
 
             AVR_WR_LV(4, WRL, RR, er)
             If er = ERR_Valid Then
-                LFuse = RR(3)
+                LFuseByte = RR(3)
                 AVR_Ready = AVR_Is_Busy
                 While (AVR_Ready <> AVR_Is_Busy)
                     AVR_Busy_LV(AVR_Ready, er)
@@ -1010,7 +1010,7 @@ Public Class Form1
 
                 AVR_WR_LV(4, WRE, RR, er)
                 If er = ERR_Valid Then
-                    EFuse = RR(3)
+                    EFuseByte = RR(3)
                     er = ERR_Valid
                     Exit Sub
                 End If
@@ -1600,7 +1600,7 @@ Public Class Form1
 
 
     ' High Voice Fuse Read
-    Private Sub AVR_ReadFuse_HV(ByRef HFuse As Byte, ByRef LFuse As Byte, ByRef EFuse As Byte, ByRef er As Int32)
+    Private Sub AVR_ReadFuse_HV(ByRef HFuseByte As Byte, ByRef LFuseByte As Byte, ByRef EFuseByte As Byte, ByRef er As Int32)
         Dim Ins(0 To 2) As Byte
         Dim Iinh(0 To 2) As Byte
         Dim Iinl(0 To 2) As Byte
@@ -1627,13 +1627,13 @@ Public Class Form1
         ' RR(2).
         AVR_WR_HV(3, Ins, Iinh, RR, er)
         If er = ERR_Valid Then
-            HFuse = RR(2)
+            HFuseByte = RR(2)
             AVR_WR_HV(3, Ins, Iinl, RR, er)
             If er = ERR_Valid Then
-                LFuse = RR(2)
+                LFuseByte = RR(2)
                 AVR_WR_HV(3, Ins, Iine, RR, er)
                 If er = ERR_Valid Then
-                    EFuse = RR(2)
+                    EFuseByte = RR(2)
                     er = ERR_Valid
                     Exit Sub
                 End If
