@@ -489,7 +489,7 @@ Public Class Form1
         ' KB parts. It is also the number of words sent per page.
         Dim DType As Byte
 
-        Dim PageNum As Int32
+        Dim PageAdr As Int32
 
         ' Select Device type
         If ATmega88.Checked = True Or ATtiny85.Checked = True Or OtherDevice8kB.Checked = True Then
@@ -555,11 +555,11 @@ Public Class Form1
             Next
             ' The page start is a word address and always a multiple of DType. This keeps the low
             ' address byte plus the in-page offset within a Byte in the HVSP routines.
-            PageNum = ((BgnPageNum + i) * DType)
+            PageAdr = ((BgnPageNum + i) * DType)
             If Mode_LVSP.Checked = True Then
-                AVR_WriteFlash_LV(PageNum, DType, WriteBuff, er)
+                AVR_WriteFlash_LV(PageAdr, DType, WriteBuff, er)
             Else
-                AVR_WriteFlash_HV(PageNum, DType, WriteBuff, er)
+                AVR_WriteFlash_HV(PageAdr, DType, WriteBuff, er)
             End If
             If er <> ERR_Valid Then
                 Throw New AVR_RW_Exception(My.Resources.ErrWriteFlash)
@@ -588,11 +588,11 @@ Public Class Form1
         End If
 
         For i = 0 To EndPageNum - BgnPageNum
-            PageNum = ((BgnPageNum + i) * DType)
+            PageAdr = ((BgnPageNum + i) * DType)
             If Mode_LVSP.Checked = True Then
-                AVR_ReadFlash_LV(PageNum, DType, ReadBuff, er)
+                AVR_ReadFlash_LV(PageAdr, DType, ReadBuff, er)
             Else
-                AVR_ReadFlash_HV(PageNum, DType, ReadBuff, er)
+                AVR_ReadFlash_HV(PageAdr, DType, ReadBuff, er)
             End If
             If er <> ERR_Valid Then
                 Throw New AVR_RW_Exception(My.Resources.ErrReadFlash)
@@ -632,7 +632,7 @@ Public Class Form1
 
         Dim DType As Byte
 
-        Dim PageNum As Int32
+        Dim PageAdr As Int32
         Dim er As Int32
 
         DType = PageEEPROM
@@ -671,11 +671,11 @@ Public Class Form1
                 WriteBuff(j) = WriteData(i, j)
             Next
             ' Byte address of the page, always a multiple of 4.
-            PageNum = ((BgnPageNum + i) * DType)
+            PageAdr = ((BgnPageNum + i) * DType)
             If Mode_LVSP.Checked = True Then
-                AVR_WriteEEPROM_LV(PageNum, DType, WriteBuff, er)
+                AVR_WriteEEPROM_LV(PageAdr, DType, WriteBuff, er)
             Else
-                AVR_WriteEEPROM_HV(PageNum, DType, WriteBuff, er)
+                AVR_WriteEEPROM_HV(PageAdr, DType, WriteBuff, er)
             End If
             If er <> ERR_Valid Then
                 Throw New AVR_RW_Exception(My.Resources.ErrWriteEEPROM)
@@ -692,11 +692,11 @@ Public Class Form1
         Next
 
         For i = 0 To EndPageNum - BgnPageNum
-            PageNum = ((BgnPageNum + i) * DType)
+            PageAdr = ((BgnPageNum + i) * DType)
             If Mode_LVSP.Checked = True Then
-                AVR_ReadEEPROM_LV(PageNum, DType, ReadBuff, er)
+                AVR_ReadEEPROM_LV(PageAdr, DType, ReadBuff, er)
             Else
-                AVR_ReadEEPROM_HV(PageNum, DType, ReadBuff, er)
+                AVR_ReadEEPROM_HV(PageAdr, DType, ReadBuff, er)
             End If
             If er <> ERR_Valid Then
                 Throw New AVR_RW_Exception(My.Resources.ErrReadEEPROM)
@@ -1107,7 +1107,7 @@ Public Class Form1
 
         Dim WR(0 To 3) As Byte
         Dim RR(0 To 3) As Byte
-        Dim i, j, PageNum As Int32
+        Dim i, j, ReadAdr As Int32
         Dim SDI As Int32
         Dim SDO As Byte
         ' 64 words at two instructions each need 64*2*64+1 = 8193 entries, which is under 9001.
@@ -1118,17 +1118,17 @@ Public Class Form1
 
         DataCnt = 0
         For i = 0 To PageLength - 1
-            PageNum = (PageAdr) + i
+            ReadAdr = (PageAdr) + i
             WR(0) = &H20
-            WR(1) = (PageNum >> 8) And &HFF
-            WR(2) = (PageNum) And &HFF
+            WR(1) = (ReadAdr >> 8) And &HFF
+            WR(2) = (ReadAdr) And &HFF
             WR(3) = &H0
 
             AVR_Instruction_LV(4, WR, ins, DataCnt, er)
 
             WR(0) = &H28
-            WR(1) = (PageNum >> 8) And &HFF
-            WR(2) = (PageNum) And &HFF
+            WR(1) = (ReadAdr >> 8) And &HFF
+            WR(2) = (ReadAdr) And &HFF
             WR(3) = &H0
 
             AVR_Instruction_LV(4, WR, ins, DataCnt, er)
@@ -1237,7 +1237,7 @@ Public Class Form1
 
         Dim WR(0 To 3) As Byte
         Dim RR(0 To 3) As Byte
-        Dim SDI, PageNum, i As Int32
+        Dim SDI, ReadAdr, i As Int32
         Dim SDO As Byte
         Dim ins(0 To 9000) As Byte
         Dim data(0 To 9000) As Byte
@@ -1246,10 +1246,10 @@ Public Class Form1
 
         DataCnt = 0
         For i = 0 To PageLength - 1
-            PageNum = (PageAdr) + i
+            ReadAdr = (PageAdr) + i
             WR(0) = &HA0
-            WR(1) = (PageNum >> 8) And &HFF
-            WR(2) = (PageNum) And &HFF
+            WR(1) = (ReadAdr >> 8) And &HFF
+            WR(2) = (ReadAdr) And &HFF
             WR(3) = &H0
 
             AVR_Instruction_LV(4, WR, ins, DataCnt, er)
