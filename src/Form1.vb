@@ -324,7 +324,7 @@ Public Class Form1
         Dim dlgResult As DialogResult = Dialog.ShowDialog()
 
         If (dlgResult = System.Windows.Forms.DialogResult.OK) Then
-            FirmwareFolder.Text = (Dialog.SelectedPath.ToString)
+            FirmwareFolder.Text = Dialog.SelectedPath
         End If
         ' Dir returns the first matching file name and leaves the box empty when nothing matches.
         ' This runs even when the dialog is cancelled, so the names are refreshed from the current
@@ -868,7 +868,7 @@ Public Class Form1
         Dim En_byte As Byte
         Dim BaudRate As Int32
 
-        FT_Status = FT_OpenBySerialNumber(FT232RL_Serial.Text.ToString(), FT_OPEN_BY_SERIAL_NUMBER, FT_Handle)
+        FT_Status = FT_OpenBySerialNumber(FT232RL_Serial.Text, FT_OPEN_BY_SERIAL_NUMBER, FT_Handle)
 
         If FT_Status <> FT_OK Then
             Throw New AVR_RW_Exception(My.Resources.ErrOpenFT232RL)
